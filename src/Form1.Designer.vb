@@ -209,13 +209,11 @@ Partial Class Form1
         '
         'chk_Run
         '
-        Me.chk_Run.Appearance = System.Windows.Forms.Appearance.Button
+        Me.chk_Run.AutoSize = True
         Me.chk_Run.Location = New System.Drawing.Point(120, 300)
         Me.chk_Run.Name = "chk_Run"
-        Me.chk_Run.Size = New System.Drawing.Size(120, 26)
         Me.chk_Run.TabIndex = 11
         Me.chk_Run.Text = "Run"
-        Me.chk_Run.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'tmr_Waveform
         '
@@ -224,7 +222,7 @@ Partial Class Form1
         '
         'Form1
         '
-        Me.ClientSize = New System.Drawing.Size(256, 338)
+        Me.ClientSize = New System.Drawing.Size(256, 330)
         Me.Controls.Add(Me.lbl_SlotOutput)
         Me.Controls.Add(Me.txt_SlotOutput)
         Me.Controls.Add(Me.lbl_SlotAmplitude)
