@@ -1,6 +1,4 @@
 ' Stand-in for the maker's Pribevel library: a timer that ticks about every millisecond.
-Imports System.Diagnostics
-Imports System.Threading
 
 Public Class AccurateTimer
     ''' <summary>Raised on a background thread with the milliseconds elapsed since creation.</summary>

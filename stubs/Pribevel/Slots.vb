@@ -1,7 +1,6 @@
 ' Stand-in for the maker's Pribevel library: numbered Single values shared between the programs
 ' of this machine through a memory-mapped file in the temp folder, Pribevel_Slots.bin:
 ' Count slots of 4 bytes each, slot N at byte N * 4, little-endian.
-Imports System.IO
 Imports System.IO.MemoryMappedFiles
 
 Public Class Slots
