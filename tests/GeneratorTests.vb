@@ -12,6 +12,7 @@ Public Class GeneratorTests
     ' no input slots; returns the milliseconds at which the period stands at position 0.
     Private Shared Function Start() As Double
         AccTimer = Nothing
+        Threading.Thread.Sleep(5) ' lets a background tick already under way end
         SlotOut = TestSlot : SlotAmp = -1 : SlotShift = -1 : SlotFreq = -1
         Amplitude = 1000 : Shift = 500 : ConstantSpeed = False : RunEnabled = True
         NewFrequency = 1 : WaveShape = WaveShapes.Sawtooth
