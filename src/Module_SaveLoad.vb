@@ -278,6 +278,8 @@ Module Module_SaveLoad
 
                     Case "Form1_Top"          : Form1.Top = Val_Int(FL)
                     Case "Form1_Left"         : Form1.Left = Val_Int(FL)
+                    Case "Form1_Width"        : Form1.Width = Val_Int(FL)
+                    Case "Form1_Height"       : Form1.Height = Val_Int(FL)
                     Case "Form1_WindowState"  : Form1.WindowState = CType(Val(FL), FormWindowState)
                     Case "SlotOutput"         : Form1.txt_SlotOutput.NumericValueInteger = Val_Int(FL)
                     Case "SlotAmplitude"      : Form1.txt_SlotAmplitude.NumericValueInteger = Val_Int(FL)

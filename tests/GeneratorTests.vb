@@ -146,7 +146,9 @@ Public Class GeneratorTests
         f.chk_ConstantSpeed.Checked = True
         f.cmb_Shape.Text = "Ocg2"
         f.Left = -5000
+        f.Size = New Size(300, 400)
         Save_INI()
+        f.Size = New Size(256, 330)
         f.txt_SlotShift.NumericValueInteger = -1
         f.txt_Amplitude.NumericValue = 1000
         f.chk_ConstantSpeed.Checked = False
@@ -158,6 +160,7 @@ Public Class GeneratorTests
         Assert.True(ConstantSpeed)
         Assert.Equal(WaveShapes.Ocg2, WaveShape)
         Assert.True(f.Right >= 100)
+        Assert.Equal(New Size(300, 400), f.Size)
     End Sub
 
     <Fact>
