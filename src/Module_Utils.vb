@@ -35,7 +35,7 @@ Module Module_Utils
             For i As Integer = 0 To NewSize - 1
                 n = 0
                 v = 0
-                For k As Integer = CInt(i / Steps) To CInt((i + 1) / Steps) - 1
+                For k As Integer = CInt(i / NewSize * OldSize) To CInt((i + 1) / NewSize * OldSize) - 1
                     v += aold(k)
                     n += 1
                 Next

@@ -168,8 +168,8 @@ Public Class GeneratorTests
         Dim a() As Single = {0, 10, 20, 30, 40}
         Array_Resample(a, 10)
         Assert.Equal({0!, 10!, 10!, 15!, 20!, 20!, 25!, 30!, 30!, 40!}, a)
-        Dim b() As Single = {0, 2, 10, 14, 12}
+        Dim b() As Single = {0, 2, 10, 14, 18}
         Array_Resample(b, 2)
-        Assert.Equal({1!, 12!}, b)
+        Assert.Equal({1!, 14!}, b)
     End Sub
 End Class
