@@ -118,44 +118,44 @@ Module Module_WaveGenerator
             Case WaveShapes.Ecg1
                 ' Position in the period maps to an index: with 4000 points, t2 = 250 reads point
                 ' 1000. Mod keeps the index inside the array.
-                t2 = CDbl(t2) / 1000 * EcgData1.Length
-                NewValue = EcgData1(CInt(Floor(CDbl(t2) Mod EcgData1.Length)))
+                t2 = t2 / 1000 * EcgData1.Length
+                NewValue = EcgData1(CInt(Floor(t2 Mod EcgData1.Length)))
 
             Case WaveShapes.Ecg2
-                t2 = CDbl(t2) / 1000 * EcgData2.Length
-                NewValue = EcgData2(CInt(Floor(CDbl(t2) Mod EcgData2.Length)))
+                t2 = t2 / 1000 * EcgData2.Length
+                NewValue = EcgData2(CInt(Floor(t2 Mod EcgData2.Length)))
 
             Case WaveShapes.Ocg1
-                t2 = CDbl(t2) / 1000 * OcgData1.Length
-                NewValue = OcgData1(CInt(Floor(CDbl(t2) Mod OcgData1.Length)))
+                t2 = t2 / 1000 * OcgData1.Length
+                NewValue = OcgData1(CInt(Floor(t2 Mod OcgData1.Length)))
 
             Case WaveShapes.Ocg2
-                t2 = CDbl(t2) / 1000 * OcgData2.Length
-                NewValue = OcgData2(CInt(Floor(CDbl(t2) Mod OcgData2.Length)))
+                t2 = t2 / 1000 * OcgData2.Length
+                NewValue = OcgData2(CInt(Floor(t2 Mod OcgData2.Length)))
 
             Case WaveShapes.Ocg3
-                t2 = CDbl(t2) / 1000 * OcgData3.Length
-                NewValue = OcgData3(CInt(Floor(CDbl(t2) Mod OcgData3.Length)))
+                t2 = t2 / 1000 * OcgData3.Length
+                NewValue = OcgData3(CInt(Floor(t2 Mod OcgData3.Length)))
 
             Case WaveShapes.UserShape1
-                t2 = CDbl(t2) / 1000 * UserShape1.Length
-                NewValue = UserShape1(CInt(Floor(CDbl(t2) Mod UserShape1.Length)))
+                t2 = t2 / 1000 * UserShape1.Length
+                NewValue = UserShape1(CInt(Floor(t2 Mod UserShape1.Length)))
 
             Case WaveShapes.UserShape2
-                t2 = CDbl(t2) / 1000 * UserShape2.Length
-                NewValue = UserShape2(CInt(Floor(CDbl(t2) Mod UserShape2.Length)))
+                t2 = t2 / 1000 * UserShape2.Length
+                NewValue = UserShape2(CInt(Floor(t2 Mod UserShape2.Length)))
 
             Case WaveShapes.UserShape3
-                t2 = CDbl(t2) / 1000 * UserShape3.Length
-                NewValue = UserShape3(CInt(Floor(CDbl(t2) Mod UserShape3.Length)))
+                t2 = t2 / 1000 * UserShape3.Length
+                NewValue = UserShape3(CInt(Floor(t2 Mod UserShape3.Length)))
 
             Case WaveShapes.UserShape4
-                t2 = CDbl(t2) / 1000 * UserShape4.Length
-                NewValue = UserShape4(CInt(Floor(CDbl(t2) Mod UserShape4.Length)))
+                t2 = t2 / 1000 * UserShape4.Length
+                NewValue = UserShape4(CInt(Floor(t2 Mod UserShape4.Length)))
 
             Case WaveShapes.UserShape5
-                t2 = CDbl(t2) / 1000 * UserShape5.Length
-                NewValue = UserShape5(CInt(Floor(CDbl(t2) Mod UserShape5.Length)))
+                t2 = t2 / 1000 * UserShape5.Length
+                NewValue = UserShape5(CInt(Floor(t2 Mod UserShape5.Length)))
         End Select
 
         ' Scales the swing around 500 by MinFreq / Frequency: with MinFreq 210, a 420 Hz wave
