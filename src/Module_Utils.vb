@@ -18,15 +18,13 @@ Module Module_Utils
 
         Dim R1 As Integer
         Dim R2 As Integer
-        Dim ix As Integer
         If NewSize > OldSize Then
             'for every old interval interpolate the new bars
             For i As Integer = 0 To OldSize - 2
                 R1 = CInt(i * Steps)
                 R2 = CInt((i + 1) * Steps) - 1
                 For k As Integer = R1 To R2
-                    ix = k
-                    anew(k) = InterpolateAndExtrapolate(R1, R2, ix, aold(i), aold(i + 1))
+                    anew(k) = InterpolateAndExtrapolate(R1, R2, k, aold(i), aold(i + 1))
                 Next
             Next
         Else
@@ -39,7 +37,7 @@ Module Module_Utils
                     v += aold(k)
                     n += 1
                 Next
-                anew(i) = CSng(v / n)
+                anew(i) = v / n
             Next
         End If
         ' The caller's array is replaced by the new one.
