@@ -87,8 +87,8 @@ Module Module_SaveLoad
             ' combined working area, and at least 32 x 24.
             .Width = Math.Min(.Width, SB.Width)
             .Height = Math.Min(.Height, SB.Height)
-            .Width = Math.Max(.Width, 320 \ 10)
-            .Height = Math.Max(.Height, 240 \ 10)
+            .Width = Math.Max(.Width, 32)
+            .Height = Math.Max(.Height, 24)
             ' Left at most SB.Right - 50 and top at most SB.Bottom - 100, so part of the form
             ' stays inside the right and bottom edges.
             .Left = Math.Min(.Left, SB.Right - 50)
